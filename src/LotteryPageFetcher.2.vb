@@ -1,4 +1,27 @@
 Partial Public Class LotteryPageFetcher
+    Public 线路 As Integer
+    Public 失败次数 As Integer
+    Public 更新时间点 As Date
+
+    Public Route0Names As String()
+    Public Route0Codes As String()
+    Public Route1Names As String()
+    Public Route1Codes As String()
+    Public Route3Names As String()
+    Public Route3Codes As String()
+    Public Route5Names As String()
+    Public Route6Names As String()
+    Public Route7Names As String()
+    Public Route7Codes As String()
+    Public Route8Names As String()
+    Public Route8Codes As String()
+    Public Route9Names As String()
+    Public Route9Codes As String()
+    Public Route10Codes As String()
+    Public Route11Names As String()
+    Public Route11Codes As String()
+    Public Route12Names As String()
+    Public Route12Codes As String()
 
     ''' <summary>
     ''' Fetches one page of draw history for 彩票名称 over route 线路 and returns its rows as string

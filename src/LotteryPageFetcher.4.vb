@@ -12,6 +12,22 @@ Partial Public Class LotteryPageFetcher
     Dim cn理论截止时间Arr As List(Of String)
     Dim _salesDeadline As Date
 
+    '请求线程读取的参数
+    Structure GetRequestParams
+        Dim RefPageUri As Uri
+        Dim Cookies As String
+        Dim GetPageUri As Uri
+    End Structure
+    Structure PostRequestParams
+        Dim RefPageUri As Uri
+        Dim Cookies As String
+        Dim PostPageUri As Uri
+        Dim PostMsg As String
+        Dim Proxy As String
+    End Structure
+    Dim get参数 As GetRequestParams
+    Dim post参数 As PostRequestParams
+
     '读取的网页源码
     Partial Public Class 返回网页源码
         Dim _encoding As Encoding
@@ -22,6 +38,21 @@ Partial Public Class LotteryPageFetcher
             webClient = New WebClient
         End Sub
         Dim WithEvents webClient As WebClient
+
+        ''' <summary>
+        ''' 下载地址并按编码解码，失败时重试，全部失败返回 ""
+        ''' </summary>
+        Public Function j(ByVal 地址 As String, ByVal 编码 As Encoding) As String
+            _encoding = 编码
+            For _retryCount = 1 To 3
+                Try
+                    _pageSource = _encoding.GetString(webClient.DownloadData(地址))
+                    Return _pageSource
+                Catch ex As Exception
+                End Try
+            Next
+            Return ""
+        End Function
     End Class
 
 
@@ -218,6 +249,8 @@ Partial Public Class LotteryPageFetcher
             Return
         End Try
     End Sub
+
+    Private Declare Unicode Function InternetGetCookieEx Lib "wininet.dll" (ByVal url As String, ByVal cookieName As String, ByVal cookieData As StringBuilder, ByRef size As Integer, ByVal flags As Integer, ByVal reserved As IntPtr) As Boolean
 
     ''' <summary>
     '''  Cookies读取函数，返回格式为 text1=a; text2=b; text3=c

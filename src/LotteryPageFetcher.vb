@@ -153,4 +153,23 @@ Partial Public Class LotteryPageFetcher
     Public _drawNumbers As New List(Of String)
     Public 版本号 As String = ""
 
+    ''' <summary>
+    ''' 自动更新：到了更新时间点就读第1页，没有更新成功则60秒后再尝试
+    ''' </summary>
+    Private Sub UpdateLoop()
+        Do
+            Try
+                If stopxc = False AndAlso 全部彩票名称.Contains(彩票名称) AndAlso Now >= 更新时间点 Then
+                    tssl.Text = _messageSets(Array.IndexOf(_messageSetIndexes, 线路))(0).Replace("20xx", Now.Year)
+                    失败次数 = 0
+                    获取某页数据(1)
+                    If 更新时间点 <= Now Then 更新时间点 = Now.AddSeconds(60)
+                End If
+            Catch ex As Exception
+                更新时间点 = Now.AddSeconds(60)
+            End Try
+            Thread.Sleep(1000)
+        Loop
+    End Sub
+
 End Class
