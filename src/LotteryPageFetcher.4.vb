@@ -9,7 +9,7 @@ Partial Public Class LotteryPageFetcher
 
     '控制结束所有正在执行中的命令
     Public stopxc As Boolean
-    Dim cn理论截止时间Arr As List(Of String)
+    Dim cn理论截止时间Arr As New List(Of String)
     Dim _salesDeadline As Date
 
     '请求线程读取的参数
@@ -361,21 +361,21 @@ Partial Public Class LotteryPageFetcher
             start = Date.Parse("20:05")
             For i = 1 To 23
                 _periodNumbers.Add(Format(i, "000"))
-                cn理论截止时间Arr.Add(Format(start, "yyyyMMdd HH:mm"))
+                cn理论截止时间Arr.Add(Format(start, "HH:mm"))
                 start = start.AddMinutes(5)
             Next
 
             start = Date.Parse("22:50")
             For i = 24 To 96
                 _periodNumbers.Add(Format(i, "000"))
-                cn理论截止时间Arr.Add(Format(start, "yyyyMMdd HH:mm"))
+                cn理论截止时间Arr.Add(Format(start, "HH:mm"))
                 start = start.AddMinutes(10)
             Next
 
             start = Date.Parse("22:50")
             For i = 97 To 120
                 _periodNumbers.Add(Format(i, "000"))
-                cn理论截止时间Arr.Add(Format(start, "yyyyMMdd HH:mm"))
+                cn理论截止时间Arr.Add(Format(start, "HH:mm"))
                 start = start.AddMinutes(5)
             Next
         ElseIf 彩票名称 = "福彩7星彩" Then
@@ -383,14 +383,14 @@ Partial Public Class LotteryPageFetcher
             start = Date.Parse("11:50")
             For i = 1 To 83
                 _periodNumbers.Add(Format(i, "000"))
-                cn理论截止时间Arr.Add(Format(start, "yyyyMMdd HH:mm"))
+                cn理论截止时间Arr.Add(Format(start, "HH:mm"))
                 start = start.AddMinutes(10)
             Next
 
             start = Date.Parse("21:10")
             For i = 84 To 96
                 _periodNumbers.Add(Format(i, "000"))
-                cn理论截止时间Arr.Add(Format(start, "yyyyMMdd HH:mm"))
+                cn理论截止时间Arr.Add(Format(start, "HH:mm"))
                 start = start.AddMinutes(10)
             Next
         ElseIf 彩票名称 = "体彩11选5" Then
@@ -398,7 +398,7 @@ Partial Public Class LotteryPageFetcher
             start = Date.Parse(首开时间(index彩票))
             For i = 1 To 一天或年销售期数(index彩票)
                 _periodNumbers.Add(Format(i, "000"))
-                cn理论截止时间Arr.Add(Format(start, "yyyyMMdd HH:mm"))
+                cn理论截止时间Arr.Add(Format(start, "HH:mm"))
                 start = start.AddMinutes(30)
             Next
         Else
@@ -407,7 +407,7 @@ Partial Public Class LotteryPageFetcher
             start = Date.Parse(首开时间(index彩票))
             For i = 1 To 一天或年销售期数(index彩票)
                 _periodNumbers.Add(Format(i, "000"))
-                cn理论截止时间Arr.Add(Format(start, "yyyyMMdd HH:mm"))
+                cn理论截止时间Arr.Add(Format(start, "HH:mm"))
                 start = start.AddMinutes(10)
             Next
         End If
@@ -429,7 +429,7 @@ Partial Public Class LotteryPageFetcher
 
         For i As Integer = 0 To cn理论截止时间Arr.Count - 1
             If cn理论截止时间Arr.Item(i) > Format(thisM, "HH:mm") Then
-                Dim thismjz As Date = Date.Parse(Format(Now, "yyyyMMdd ") & cn理论截止时间Arr.Item(i))
+                Dim thismjz As Date = Date.Parse(Format(Now, "yyyy-MM-dd ") & cn理论截止时间Arr.Item(i))
 
                 If DateTime.Compare(thisM, thismjz.AddSeconds(-提前截止秒数)) < 0 Then
                     Return Format(Now, "yyyyMMdd-") & _periodNumbers.Item(i Mod _periodNumbers.Count)
@@ -452,7 +452,7 @@ Partial Public Class LotteryPageFetcher
 
         Dim 期号 As String = 返回理论当前销售期(提前截止秒数).Split("-")(1)
         Dim 理论截止 As Date
-        理论截止 = Date.Parse(Format(Now, "yyyyMMdd ") & cn理论截止时间Arr.Item(CInt(期号) - 1)).AddSeconds(-提前截止秒数)
+        理论截止 = Date.Parse(Format(Now, "yyyy-MM-dd ") & cn理论截止时间Arr.Item(CInt(期号) - 1)).AddSeconds(-提前截止秒数)
         _salesDeadline = 理论截止
         Return 理论截止
     End Function
