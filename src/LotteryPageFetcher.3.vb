@@ -64,12 +64,12 @@ Partial Public Class LotteryPageFetcher
             End If
         Else
             If 最新期号.Contains("-") = True Then
-                Dim s() As String = 最新期号.Split("-")
+                Dim s() As String = {最新期号.Substring(0, 最新期号.LastIndexOf("-")), 最新期号.Substring(最新期号.LastIndexOf("-") + 1)}
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     If CInt(s(1)) + 1 <= 一天或年销售期数(Array.IndexOf(全部彩票名称, 彩票名称)) Then
                         Return s(0) & "-" & Format(CInt(s(1)) + 1, "00")
                     Else
-                        s(0) = Format(CInt(s(0)), "yyyyMMdd")
+                        s(0) = Format(CInt(s(0)), "0000-00-00")
                         Dim d As Date = Date.Parse(s(0))
                         Return Format(d.AddDays(1), "yyyyMMdd") & "-01"
                     End If
@@ -79,7 +79,6 @@ Partial Public Class LotteryPageFetcher
                     If CInt(s(1)) + 1 <= 一天或年销售期数(Array.IndexOf(全部彩票名称, 彩票名称)) Then
                         Return s(0) & "-" & Format(CInt(s(1)) + 1, "00")
                     Else
-                        s(0) = Format(CInt(s(0)), "yyyy-MM-dd")
                         Dim d As Date = Date.Parse(s(0))
                         Return Format(d.AddDays(1), "yyyy-MM-dd") & "-01"
                     End If
@@ -123,12 +122,12 @@ Partial Public Class LotteryPageFetcher
         Else
             ' High-frequency numbers here must contain "-"; unlike the forward step there is no
             ' plain-integer case.
-            Dim s() As String = 最新期号.Split("-")
+            Dim s() As String = {最新期号.Substring(0, 最新期号.LastIndexOf("-")), 最新期号.Substring(最新期号.LastIndexOf("-") + 1)}
             If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                 If CInt(s(1)) - 1 > 0 Then
                     Return s(0) & "-" & Format(CInt(s(1)) - 1, "00")
                 Else
-                    s(0) = Format(CInt(s(0)), "yyyyMMdd")
+                    s(0) = Format(CInt(s(0)), "0000-00-00")
                     Dim d As Date = Date.Parse(s(0))
                     Return Format(d.AddDays(-1), "yyyyMMdd") & "-" & Format(一天或年销售期数(Array.IndexOf(全部彩票名称, 彩票名称)), "00")
                 End If
@@ -137,7 +136,6 @@ Partial Public Class LotteryPageFetcher
                 If CInt(s(1)) - 1 > 0 Then
                     Return s(0) & "-" & Format(CInt(s(1)) - 1, "00")
                 Else
-                    s(0) = Format(CInt(s(0)), "yyyy-MM-dd")
                     Dim d As Date = Date.Parse(s(0))
                     Return Format(d.AddDays(-1), "yyyy-MM-dd") & "-" & Format(一天或年销售期数(Array.IndexOf(全部彩票名称, 彩票名称)), "00")
                 End If
