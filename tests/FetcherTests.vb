@@ -1,6 +1,11 @@
 Imports System.Net
 Imports System.Text
 
+' Each fetcher's update loop sets tssl.Text from its own thread, and Mono's text measuring does
+' not bear two threads at once; the tests that start the loop run one at a time, and the others
+' keep it stopped with stopxc.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class FetcherTests
     <Fact>
     Public Sub EncryptedTextComesBackOnlyWithItsKey()

@@ -1,6 +1,6 @@
 Public Class IssueNumberTests
     Private Shared Function Fetcher(ByVal 名称 As String) As LotteryPageFetcher
-        Dim f As New LotteryPageFetcher
+        Dim f As New LotteryPageFetcher With {.stopxc = True}
         f.彩票名称 = 名称
         Return f
     End Function

@@ -1,7 +1,7 @@
 Public Class ScheduleTests
     <Fact>
     Public Sub DrawTimeAndDeadlineOfAStandardIssue()
-        Dim f As New LotteryPageFetcher
+        Dim f As New LotteryPageFetcher With {.stopxc = True}
         f.彩票名称 = "重庆时时彩"
         Assert.Equal(New Date(2014, 12, 15, 0, 50, 0), f.返回理论开奖时间("20141215-005"))
         Assert.Equal(New Date(2014, 12, 15, 0, 49, 0), f.返回理论销售截止时间("20141215-005"))
@@ -11,14 +11,14 @@ Public Class ScheduleTests
 
     <Fact>
     Public Sub Fc3dLastDrawFallsOnTheNextDay()
-        Dim f As New LotteryPageFetcher
+        Dim f As New LotteryPageFetcher With {.stopxc = True}
         f.彩票名称 = "福彩3D"
         Assert.Equal(New Date(2014, 12, 16, 0, 45, 0), f.返回理论开奖时间("20141215-120"))
     End Sub
 
     <Fact>
     Public Sub CurrentDrawAndItsDeadlineToday()
-        Dim f As New LotteryPageFetcher
+        Dim f As New LotteryPageFetcher With {.stopxc = True}
         f.彩票名称 = "重庆时时彩"
         Dim 截止 As Date = f.返回理论销售截止时间(60)
         Dim 当前期 As String = f.返回理论当前销售期(60)
