@@ -120,8 +120,8 @@ Partial Public Class LotteryPageFetcher
                 Return Format(CInt(s(0)) - 1, "00") & 一天或年销售期数(Array.IndexOf(全部彩票名称, 彩票名称))
             End If
         Else
-            ' High-frequency numbers here must contain "-"; unlike the forward step there is no
-            ' plain-integer case.
+            ' Plain integers keep their width when decremented, as in the forward step.
+            If 最新期号.Contains("-") = False Then Return Format(CInt(最新期号) - 1, StrDup(最新期号.Length, "0"))
             Dim s() As String = {最新期号.Substring(0, 最新期号.LastIndexOf("-")), 最新期号.Substring(最新期号.LastIndexOf("-") + 1)}
             If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                 If CInt(s(1)) - 1 > 0 Then

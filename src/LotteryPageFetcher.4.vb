@@ -372,7 +372,8 @@ Partial Public Class LotteryPageFetcher
                 start = start.AddMinutes(10)
             Next
 
-            start = Date.Parse("22:50")
+            ' Period 97 follows period 96 (10:50).
+            start = Date.Parse("11:00")
             For i = 97 To 120
                 _periodNumbers.Add(Format(i, "000"))
                 cn理论截止时间Arr.Add(Format(start, "HH:mm"))

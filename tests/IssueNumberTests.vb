@@ -46,6 +46,7 @@ Public Class IssueNumberTests
     <Fact>
     Public Sub PlainIntegerKeepsItsWidth()
         Assert.Equal("0100", Fetcher("重庆时时彩").求下期期号("0099"))
+        Assert.Equal("0099", Fetcher("重庆时时彩").求上期期号("0100"))
     End Sub
 
     <Fact>

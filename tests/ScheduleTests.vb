@@ -13,7 +13,8 @@ Public Class ScheduleTests
     Public Sub Fc3dLastDrawFallsOnTheNextDay()
         Dim f As New LotteryPageFetcher With {.stopxc = True}
         f.彩票名称 = "福彩3D"
-        Assert.Equal(New Date(2014, 12, 16, 0, 45, 0), f.返回理论开奖时间("20141215-120"))
+        Assert.Equal(New Date(2014, 12, 15, 11, 0, 0), f.返回理论开奖时间("20141215-097"))
+        Assert.Equal(New Date(2014, 12, 16, 12, 55, 0), f.返回理论开奖时间("20141215-120"))
     End Sub
 
     <Fact>
