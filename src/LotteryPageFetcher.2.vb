@@ -359,10 +359,11 @@ Partial Public Class LotteryPageFetcher
                 mv = New Uri(LocalizedText.Default.GetText(6752))
                 Dim lb As New 返回网页源码
                 rrr = lb.j(mv.ToString(), System.Text.Encoding.UTF8)
-                ' Unlike the first download, an empty second download restarts the loop without
-                ' increasing 失败次数.
                 If rrr = "" And stopxc = False Then
-                    Continue While
+                    失败次数 += 1
+                    If 失败次数 <= 2 Then
+                        Continue While
+                    End If
                 End If
                 Try
                     ' Index (3) needs at least three start markers in the second page.
@@ -428,9 +429,12 @@ Partial Public Class LotteryPageFetcher
                             ' current day.
                             sm1 = New Uri(LocalizedText.Default.GetText(6920) & Route3Codes(N) & LocalizedText.Default.GetText(7076) & Format(Now, LocalizedText.Default.GetText(7092)))
                             rrr = FetchPageByGet(sm1, _cookieHeader, sm1)
-                            ' Continue Do repeats only this download and does not increase 失败次数.
+                            ' Continue Do repeats only this download.
                             If rrr = "" And stopxc = False Then
-                                Continue Do
+                                失败次数 += 1
+                                If 失败次数 <= 2 Then
+                                    Continue Do
+                                End If
                             End If
                             scln = Split(rrr, LocalizedText.Default.GetText(7116)).ToList
                             scln.RemoveAt(0)
@@ -590,7 +594,10 @@ Partial Public Class LotteryPageFetcher
                     Dim pv As New Uri(LocalizedText.Default.GetText(7894) & qhr8(0) & LocalizedText.Default.GetText(8004) & qhr8(1) & LocalizedText.Default.GetText(8028) & qhr8(2))
                     rrr = FetchPageByGet(mv, _cookieHeader, pv)
                     If rrr = "" And stopxc = False Then
-                        Continue While
+                        失败次数 += 1
+                        If 失败次数 <= 2 Then
+                            Continue While
+                        End If
                     End If
                     ' These cuts run outside the Try. A missing marker, or a link that Uri cannot
                     ' parse, raises to the caller instead of returning an empty array.
@@ -614,7 +621,10 @@ Partial Public Class LotteryPageFetcher
                     Dim pv As New Uri(LocalizedText.Default.GetText(8128) & rm & LocalizedText.Default.GetText(8224))
                     rrr = FetchPageByGet(mv, _cookieHeader, pv)
                     If rrr = "" And stopxc = False Then
-                        Continue While
+                        失败次数 += 1
+                        If 失败次数 <= 2 Then
+                            Continue While
+                        End If
                     End If
                 End If
                 Try

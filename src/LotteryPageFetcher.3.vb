@@ -289,10 +289,11 @@ Partial Public Class LotteryPageFetcher
 
     End Function
     Public Function 返回网页源码1(ByVal 地址 As String) As String
-        Dim wc As New System.Net.WebClient
-        ' Nothing here makes WebClient connect directly, ignoring the system proxy settings.
-        wc.Proxy = Nothing
-        Return wc.DownloadString(地址)
+        Using wc As New System.Net.WebClient
+            ' Nothing here makes WebClient connect directly, ignoring the system proxy settings.
+            wc.Proxy = Nothing
+            Return wc.DownloadString(地址)
+        End Using
     End Function
 
 End Class

@@ -27,6 +27,10 @@ Partial Public Class LotteryPageFetcher
     End Structure
     Dim get参数 As GetRequestParams
     Dim post参数 As PostRequestParams
+    '当前的GET请求，超时后中止，旧请求的回调不再写结果
+    Dim _getRequest As HttpWebRequest
+    '请求已失败结束，不必再等
+    Dim _requestFailed As Boolean
 
     '读取的网页源码
     Partial Public Class 返回网页源码
@@ -63,17 +67,18 @@ Partial Public Class LotteryPageFetcher
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function 返回网页源码2(ByVal 地址 As String) As String
-        Dim web As New System.Windows.Forms.WebBrowser
-        Dim sw As New Stopwatch
-        web.Url = New Uri(地址)
-        sw.Restart()
-        web.Refresh(WebBrowserRefreshOption.Completely)
-        '注意下面的10000，可按台网的实况情况适当加大时间。
-        Do While ((web.ReadyState = WebBrowserReadyState.Complete) = False AndAlso sw.ElapsedMilliseconds < 10000)
-            Application.DoEvents()
-        Loop
-        sw.Stop()
-        Return web.DocumentText
+        Using web As New System.Windows.Forms.WebBrowser
+            Dim sw As New Stopwatch
+            web.Url = New Uri(地址)
+            sw.Restart()
+            web.Refresh(WebBrowserRefreshOption.Completely)
+            '注意下面的10000，可按台网的实况情况适当加大时间。
+            Do While ((web.ReadyState = WebBrowserReadyState.Complete) = False AndAlso sw.ElapsedMilliseconds < 10000)
+                Application.DoEvents()
+            Loop
+            sw.Stop()
+            Return web.DocumentText
+        End Using
     End Function
 
     ''' <summary>
@@ -87,17 +92,21 @@ Partial Public Class LotteryPageFetcher
 
         ServicePointManager.DefaultConnectionLimit = 10000
         _pageResult = ""
+        _requestFailed = False
         Dim threadreceive As New Threading.Thread(New ThreadStart(AddressOf RunGetRequest))
         Dim b As New Stopwatch
         threadreceive.IsBackground = 1
         threadreceive.Start()
         b.Restart()
-        While _pageResult = "" And b.ElapsedMilliseconds < 20000
+        While _pageResult = "" And Not _requestFailed And b.ElapsedMilliseconds < 20000
             Application.DoEvents()
             If stopxc = True Then Exit While
         End While
         b.Stop()
         threadreceive.Abort()
+        If _getRequest IsNot Nothing Then _getRequest.Abort()
+        _getRequest = Nothing
+        Cookies = get参数.Cookies
         Return _pageResult
     End Function
     ''' <summary>
@@ -108,6 +117,7 @@ Partial Public Class LotteryPageFetcher
         System.GC.Collect()
         Dim msg As String = ""
         Dim request2 As HttpWebRequest = WebRequest.Create(get参数.GetPageUri)
+        _getRequest = request2
         Try
             msg &= "begin .Create()" & get参数.GetPageUri.AbsoluteUri & " "
             request2.Method = "GET"
@@ -118,11 +128,12 @@ Partial Public Class LotteryPageFetcher
             request2.KeepAlive = True
             request2.Proxy = Nothing
             request2.CookieContainer = New CookieContainer
-            request2.CookieContainer.SetCookies(get参数.GetPageUri, _cookieHeader)
+            request2.CookieContainer.SetCookies(get参数.GetPageUri, get参数.Cookies)
             request2.BeginGetResponse(New AsyncCallback(AddressOf OnGetResponse), request2)
         Catch e As Exception
             msg &= "异常" & get参数.GetPageUri.AbsoluteUri & " " & e.Message & " "
             request2.Abort()
+            _requestFailed = True
         End Try
     End Sub
     ''' <summary>
@@ -133,20 +144,22 @@ Partial Public Class LotteryPageFetcher
     Private Sub OnGetResponse(ByVal ar As IAsyncResult)
         Dim request As HttpWebRequest = TryCast(ar.AsyncState, HttpWebRequest)
         Dim response As HttpWebResponse
+        If request IsNot _getRequest Then Return
         Try
             response = TryCast(request.EndGetResponse(ar), HttpWebResponse)
         Catch e As Exception
             _pageResult = ""
             request.Abort()
+            _requestFailed = True
             Return
         End Try
         Dim streamResponse As StreamReader = New StreamReader(response.GetResponseStream(), _responseEncoding)
         Dim sbReturnString As New StringBuilder
         Try
             If ar Is Nothing Then Return
+            get参数.Cookies = request.CookieContainer.GetCookieHeader(get参数.GetPageUri)
+            get参数.Cookies = get参数.Cookies.Replace("; expires=GMT", "")
             _pageResult = streamResponse.ReadToEnd
-            _cookieHeader = request.CookieContainer.GetCookieHeader(get参数.GetPageUri)
-            _cookieHeader = _cookieHeader.Replace("; expires=GMT", "")
             request.Abort()
             response.Close()
             streamResponse.Close()
@@ -172,12 +185,13 @@ Partial Public Class LotteryPageFetcher
 
         ServicePointManager.DefaultConnectionLimit = 10000
         _pageResult = ""
+        _requestFailed = False
         Dim threadreceive As New Threading.Thread(New ThreadStart(AddressOf RunPostRequest))
         Dim b As New Stopwatch
         threadreceive.IsBackground = 1
         threadreceive.Start()
         b.Restart()
-        While _pageResult = "" And b.ElapsedMilliseconds < 10000
+        While _pageResult = "" And Not _requestFailed And b.ElapsedMilliseconds < 10000
             Application.DoEvents()
         End While
         b.Stop()
@@ -205,7 +219,7 @@ Partial Public Class LotteryPageFetcher
             request.KeepAlive = True
             request.Proxy = Nothing
             request.CookieContainer = New CookieContainer
-            request.CookieContainer.SetCookies(post参数.PostPageUri, _cookieHeader)
+            request.CookieContainer.SetCookies(post参数.PostPageUri, post参数.Cookies)
             If post参数.Proxy IsNot Nothing AndAlso post参数.Proxy <> "" Then
                 request.Proxy = New WebProxy(post参数.Proxy)
             End If
@@ -217,6 +231,7 @@ Partial Public Class LotteryPageFetcher
             request.BeginGetResponse(New AsyncCallback(AddressOf OnPostResponse), request)
         Catch axc As Exception
             request.Abort()
+            _requestFailed = True
         End Try
     End Sub
     ''' <summary>
@@ -232,6 +247,7 @@ Partial Public Class LotteryPageFetcher
         Catch e As Exception
             _pageResult = ""
             request.Abort()
+            _requestFailed = True
             Return
         End Try
         Dim streamResponse As StreamReader = New StreamReader(response.GetResponseStream(), _responseEncoding)

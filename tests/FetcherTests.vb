@@ -100,6 +100,28 @@ Public Class FetcherTests
     End Sub
 
     <Fact>
+    Public Sub Route3GivesUpOnAPageThatKeepsFailing()
+        Dim address As String = Nothing
+        Dim listener = Serve(New Byte() {}, "text/html", address)
+        Dim f As New LotteryPageFetcher
+        Try
+            f.Route3Names = {"重庆时时彩"}
+            f.Route3Codes = {address & "missing?day="}
+            f.线路 = 3
+            f.彩票名称 = "重庆时时彩"
+            Dim sw = Stopwatch.StartNew()
+            Do While f.更新时间点 <= Now AndAlso sw.ElapsedMilliseconds < 10000
+                Threading.Thread.Sleep(100)
+            Loop
+            Assert.Equal("重庆时时彩31", f.tssl.Text)
+            Assert.True(f.失败次数 > 2)
+        Finally
+            f.stopxc = True
+            listener.Stop()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub RouteWithoutBranchGivesNothing()
         Dim f As New LotteryPageFetcher
         f.彩票名称 = "重庆时时彩"
