@@ -86,15 +86,20 @@ Public Class FetcherTests
         End Try
     End Sub
 
+    ' Waits up to 10 seconds for the update loop to move 更新时间点 past Now.
+    Private Shared Sub WaitForNextUpdateTime(ByVal f As LotteryPageFetcher)
+        Dim sw = Stopwatch.StartNew()
+        Do While f.更新时间点 <= Now AndAlso sw.ElapsedMilliseconds < 10000
+            Threading.Thread.Sleep(100)
+        Loop
+    End Sub
+
     <Fact>
     Public Sub UpdateLoopStartsTheRouteAndTriesAgainLater()
         Dim f As New LotteryPageFetcher
         f.线路 = 0
         f.彩票名称 = "重庆时时彩"
-        Dim sw = Stopwatch.StartNew()
-        Do While f.更新时间点 <= Now AndAlso sw.ElapsedMilliseconds < 10000
-            Threading.Thread.Sleep(100)
-        Loop
+        WaitForNextUpdateTime(f)
         Assert.Equal("开始下载" & Now.Year & "年重庆时时彩", f.tssl.Text)
         Assert.True(f.更新时间点 > Now)
     End Sub
@@ -109,10 +114,7 @@ Public Class FetcherTests
             f.Route3Codes = {address & "missing?day="}
             f.线路 = 3
             f.彩票名称 = "重庆时时彩"
-            Dim sw = Stopwatch.StartNew()
-            Do While f.更新时间点 <= Now AndAlso sw.ElapsedMilliseconds < 10000
-                Threading.Thread.Sleep(100)
-            Loop
+            WaitForNextUpdateTime(f)
             Assert.Equal("重庆时时彩31", f.tssl.Text)
             Assert.True(f.失败次数 > 2)
         Finally
