@@ -34,16 +34,12 @@ Partial Public Class LotteryPageFetcher
         ' The loop exists so a branch can start over with Continue While, either to retry an empty
         ' download or after route 2 stores 3 in 线路. Because that switch is kept in 线路, later calls
         ' go straight to route 3. Every other path returns or exits.
-        While 1
-1:
+        While True
             If 线路 = 0 Then
                 Dim rr As String = ""
                 Dim rrr As String = ""
                 Dim scln As New List(Of String)
                 Dim qhr1 As New List(Of String())
-                Dim SB As New System.Text.StringBuilder
-                Dim Split123() As String
-                Split123 = New String() {LocalizedText.Default.GetText(5062), LocalizedText.Default.GetText(5070)}
                 ' 彩票名称 must appear in 全部彩票名称. Otherwise IndexOf gives -1, and this lookup sits
                 ' outside any Try, so the exception reaches the caller. rr then selects which of
                 ' the two formatting branches below runs.
@@ -65,21 +61,21 @@ Partial Public Class LotteryPageFetcher
                 End If
                 _responseEncoding = System.Text.Encoding.UTF8
                 ' 彩票名称 must be in Route0Names, or Route0Codes(-1) throws outside the Try.
-                Dim K As Integer = Array.IndexOf(Route0Names, 彩票名称) '各彩票名称数组的序号
+                Dim 序号 As Integer = Array.IndexOf(Route0Names, 彩票名称) '各彩票名称数组的序号
 
                 Dim sm As Uri
                 ' The page parameter is 0 - (页 - 1): page 1 sends 0, page 2 sends -1 and page 3
                 ' sends -2. The five names listed use a different base address.
                 If New String() {LocalizedText.Default.GetText(5126), LocalizedText.Default.GetText(5142), LocalizedText.Default.GetText(5158), LocalizedText.Default.GetText(5172), LocalizedText.Default.GetText(5186)}.Contains(彩票名称) = True Then
-                    sm = New Uri(LocalizedText.Default.GetText(5200) & Route0Codes(K) & LocalizedText.Default.GetText(5294) & 0 - (页 - 1))
+                    sm = New Uri(LocalizedText.Default.GetText(5200) & Route0Codes(序号) & LocalizedText.Default.GetText(5294) & 0 - (页 - 1))
                 Else
-                    sm = New Uri(LocalizedText.Default.GetText(5310) & Route0Codes(K) & LocalizedText.Default.GetText(5404) & 0 - (页 - 1))
+                    sm = New Uri(LocalizedText.Default.GetText(5310) & Route0Codes(序号) & LocalizedText.Default.GetText(5404) & 0 - (页 - 1))
                 End If
-                Dim sm1 As New Uri(LocalizedText.Default.GetText(5420) & Route0Codes(K))
+                Dim sm1 As New Uri(LocalizedText.Default.GetText(5420) & Route0Codes(序号))
 
-                Dim lb As New 返回网页源码
+                Dim 下载器 As New 返回网页源码
 
-                rrr = lb.j(sm.ToString(), System.Text.Encoding.UTF8)
+                rrr = 下载器.j(sm.ToString(), System.Text.Encoding.UTF8)
                 ' Retry rule used by most routes: an empty download with stopxc False increments
                 ' 失败次数 and restarts the loop while the count is 2 or less. Once the count is above
                 ' 2, or when stopxc is True, the empty text goes on to parsing, which yields no
@@ -205,12 +201,12 @@ Partial Public Class LotteryPageFetcher
                 ' below passes the same name.
                 _responseEncoding = System.Text.Encoding.GetEncoding(LocalizedText.Default.GetText(5896))
                 ' 彩票名称 must be in Route1Names, or Route1Codes(-1) throws outside the Try.
-                Dim C As Integer = Array.IndexOf(Route1Names, 彩票名称)
+                Dim 序号 As Integer = Array.IndexOf(Route1Names, 彩票名称)
                 ' 页号 goes into the address unchanged; this route has no time-window redirect.
-                Dim sm As New Uri(LocalizedText.Default.GetText(5912) & Route1Codes(C) & LocalizedText.Default.GetText(5960) & 页号)
-                Dim sm1 As New Uri(LocalizedText.Default.GetText(6000) & Route1Codes(C) & LocalizedText.Default.GetText(6048))
-                Dim lb As New 返回网页源码
-                rrr = lb.j(sm.ToString(), System.Text.Encoding.GetEncoding(LocalizedText.Default.GetText(6054)))
+                Dim sm As New Uri(LocalizedText.Default.GetText(5912) & Route1Codes(序号) & LocalizedText.Default.GetText(5960) & 页号)
+                Dim sm1 As New Uri(LocalizedText.Default.GetText(6000) & Route1Codes(序号) & LocalizedText.Default.GetText(6048))
+                Dim 下载器 As New 返回网页源码
+                rrr = 下载器.j(sm.ToString(), System.Text.Encoding.GetEncoding(LocalizedText.Default.GetText(6054)))
                 If rrr = "" And stopxc = False Then
                     失败次数 += 1
                     If 失败次数 <= 2 Then
@@ -316,7 +312,6 @@ Partial Public Class LotteryPageFetcher
                 Dim rrr As String = ""
                 Dim ln As New List(Of String)
                 Dim qhr1 As String()() = {}
-                Dim qhr2() As String = {}
                 ' 页号 is not used on this route: every page fetches the same two addresses, and the
                 ' rows carry only issue and numbers.
                 _responseEncoding = System.Text.Encoding.GetEncoding(LocalizedText.Default.GetText(6394))
@@ -324,7 +319,6 @@ Partial Public Class LotteryPageFetcher
                 Dim mv As New Uri(LocalizedText.Default.GetText(6410))
                 Dim mv1 As New Uri(LocalizedText.Default.GetText(6530))
 
-                Dim ui As String = ""
 
                 rrr = FetchPageByGet(mv, _cookieHeader, mv)
                 If rrr = "" And stopxc = False Then
@@ -357,8 +351,8 @@ Partial Public Class LotteryPageFetcher
                 End Try
 
                 mv = New Uri(LocalizedText.Default.GetText(6752))
-                Dim lb As New 返回网页源码
-                rrr = lb.j(mv.ToString(), System.Text.Encoding.UTF8)
+                Dim 下载器 As New 返回网页源码
+                rrr = 下载器.j(mv.ToString(), System.Text.Encoding.UTF8)
                 If rrr = "" And stopxc = False Then
                     失败次数 += 1
                     If 失败次数 <= 2 Then
@@ -401,9 +395,6 @@ Partial Public Class LotteryPageFetcher
                 Dim qhr1 As String()() = {}
                 Dim ps() As String = {}
                 Dim qhr2 As New List(Of String())
-                Dim SB As New System.Text.StringBuilder
-                Dim Split123() As String
-                Split123 = New String() {LocalizedText.Default.GetText(6884), LocalizedText.Default.GetText(6892)}
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     rr = LocalizedText.Default.GetText(6900)
                 Else
@@ -411,7 +402,7 @@ Partial Public Class LotteryPageFetcher
                 End If
                 _responseEncoding = System.Text.Encoding.UTF8
                 ' 彩票名称 must be in Route3Names, or Route3Codes(-1) throws.
-                Dim N As Integer = Array.IndexOf(Route3Names, 彩票名称)
+                Dim 序号 As Integer = Array.IndexOf(Route3Names, 彩票名称)
                 Dim sm1 As Uri
                 Dim x As String
                 Dim qh As String
@@ -423,11 +414,10 @@ Partial Public Class LotteryPageFetcher
                 ' day and leave the time cell empty.
                 If 页号 = 1 Then
                     Do
-3:
                         Try
                             ' The date in the address comes from Now, so page 1 targets the
                             ' current day.
-                            sm1 = New Uri(LocalizedText.Default.GetText(6920) & Route3Codes(N) & LocalizedText.Default.GetText(7076) & Format(Now, LocalizedText.Default.GetText(7092)))
+                            sm1 = New Uri(LocalizedText.Default.GetText(6920) & Route3Codes(序号) & LocalizedText.Default.GetText(7076) & Format(Now, LocalizedText.Default.GetText(7092)))
                             rrr = FetchPageByGet(sm1, _cookieHeader, sm1)
                             ' Continue Do repeats only this download.
                             If rrr = "" And stopxc = False Then
@@ -503,7 +493,7 @@ Partial Public Class LotteryPageFetcher
                     ' rm is the day for this page: page 2 gives Now.AddDays(-1), and page 3 gives
                     ' two days back.
                     rm = Format(Now.AddDays(1 - 页号), LocalizedText.Default.GetText(7374))
-                    sm1 = New Uri(LocalizedText.Default.GetText(7398) & Route3Codes(N) & LocalizedText.Default.GetText(7480) & rm)
+                    sm1 = New Uri(LocalizedText.Default.GetText(7398) & Route3Codes(序号) & LocalizedText.Default.GetText(7480) & rm)
                     rrr = FetchPageByGet(sm1, _cookieHeader, sm1)
                     If rrr = "" And stopxc = False Then
                         失败次数 += 1
@@ -566,7 +556,6 @@ Partial Public Class LotteryPageFetcher
                 Dim qhr1 As String()() = {}
                 Dim qhr8() As String = {}
                 Dim qhr11() As String = {}
-                Dim qhr2 As New System.Text.StringBuilder
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     rr = LocalizedText.Default.GetText(7704)
                 Else
@@ -588,7 +577,7 @@ Partial Public Class LotteryPageFetcher
                 qhr8 = rm.Split("-"c)
                 _responseEncoding = System.Text.Encoding.GetEncoding(LocalizedText.Default.GetText(7786))
 
-                Dim N As Integer = Array.IndexOf(Route5Names, 彩票名称)
+                Dim 序号 As Integer = Array.IndexOf(Route5Names, 彩票名称)
                 Dim mv As New Uri(LocalizedText.Default.GetText(7802))
                 If 页号 = 1 Then
                     Dim pv As New Uri(LocalizedText.Default.GetText(7894) & qhr8(0) & LocalizedText.Default.GetText(8004) & qhr8(1) & LocalizedText.Default.GetText(8028) & qhr8(2))
@@ -609,7 +598,6 @@ Partial Public Class LotteryPageFetcher
                     ' Retries the linked page until it returns text or stopxc is True, for as long
                     ' as 失败次数 stays at 2 or below. The test runs after each attempt.
                     Do
-4:
                         rrr = FetchPageByGet(mv, _cookieHeader, hm)
                         If rrr = "" And stopxc = False Then
                             失败次数 += 1
@@ -698,18 +686,17 @@ Partial Public Class LotteryPageFetcher
                 Dim scln As New List(Of String)
                 Dim pp As New List(Of String())
                 Dim qhr9(2) As String
-                Dim qhr1 As New System.Text.StringBuilder
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     rr = LocalizedText.Default.GetText(8528)
                 Else
                     rr = LocalizedText.Default.GetText(8538)
                 End If
                 _responseEncoding = System.Text.Encoding.UTF8
-                Dim R As Integer = Array.IndexOf(Route6Names, 彩票名称)
-                Dim mv As New 返回网页源码
+                Dim 序号 As Integer = Array.IndexOf(Route6Names, 彩票名称)
+                Dim 下载器 As New 返回网页源码
                 ' The address is fixed and 页号 is not part of the request, so every page returns
                 ' the same rows.
-                rrr = mv.j(LocalizedText.Default.GetText(8548), System.Text.Encoding.UTF8)
+                rrr = 下载器.j(LocalizedText.Default.GetText(8548), System.Text.Encoding.UTF8)
                 If rrr = "" And stopxc = False Then
                     失败次数 += 1
                     If 失败次数 <= 2 Then
@@ -770,8 +757,6 @@ Partial Public Class LotteryPageFetcher
                 Dim pp As New List(Of String())
                 Dim pp1 As New List(Of String())
                 Dim qhr9(2) As String
-                Dim qhr1 As New System.Text.StringBuilder
-                Dim Split123() As String = New String() {LocalizedText.Default.GetText(8970), LocalizedText.Default.GetText(8978)}
                 Dim ps() As String
                 Dim mi As String
 
@@ -784,13 +769,13 @@ Partial Public Class LotteryPageFetcher
                 Dim rm As String = Format(Now.AddDays(1 - 页号), LocalizedText.Default.GetText(9006))
 
                 _responseEncoding = System.Text.Encoding.UTF8
-                Dim z As Integer = Array.IndexOf(Route7Names, 彩票名称)
+                Dim 序号 As Integer = Array.IndexOf(Route7Names, 彩票名称)
                 ' Appending Rnd() makes each request address different.
-                Dim vr As New Uri(LocalizedText.Default.GetText(9030) & Route7Codes(z) & LocalizedText.Default.GetText(9118) & rm & LocalizedText.Default.GetText(9134) & Rnd())
-                Dim vw As New Uri(LocalizedText.Default.GetText(9144) & Route7Codes(z))
-                Dim m9v As New 返回网页源码
+                Dim vr As New Uri(LocalizedText.Default.GetText(9030) & Route7Codes(序号) & LocalizedText.Default.GetText(9118) & rm & LocalizedText.Default.GetText(9134) & Rnd())
+                Dim vw As New Uri(LocalizedText.Default.GetText(9144) & Route7Codes(序号))
+                Dim 下载器 As New 返回网页源码
 
-                rrr = m9v.j(vr.ToString, System.Text.Encoding.UTF8)
+                rrr = 下载器.j(vr.ToString, System.Text.Encoding.UTF8)
                 If rrr = "" And stopxc = False Then
                     失败次数 += 1
                     If 失败次数 <= 2 Then
@@ -895,9 +880,7 @@ Partial Public Class LotteryPageFetcher
                 Dim pp As New List(Of String())
                 Dim pp1 As New List(Of String())
                 Dim qhr1er(2) As String
-                Dim qhr1 As New System.Text.StringBuilder
-                Dim labu() As String = New String() {LocalizedText.Default.GetText(9652), LocalizedText.Default.GetText(9660)}
-                Dim sm1, sm As Uri
+                Dim sm As Uri
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     rr = LocalizedText.Default.GetText(9668)
                 Else
@@ -906,12 +889,11 @@ Partial Public Class LotteryPageFetcher
                 ' rm is the page's day, counted back from today as in route 7.
                 Dim rm As String = Format(Now.AddDays(1 - 页号), LocalizedText.Default.GetText(9688))
                 _responseEncoding = System.Text.Encoding.UTF8
-                Dim V As Integer = Array.IndexOf(Route8Names, 彩票名称)
-                sm = New Uri(LocalizedText.Default.GetText(9708) & rm & LocalizedText.Default.GetText(9806) & Route8Codes(V))
-                sm1 = sm
+                Dim 序号 As Integer = Array.IndexOf(Route8Names, 彩票名称)
+                sm = New Uri(LocalizedText.Default.GetText(9708) & rm & LocalizedText.Default.GetText(9806) & Route8Codes(序号))
 
-                Dim m21 As New 返回网页源码
-                rrr = m21.j(sm.ToString(), System.Text.Encoding.UTF8)
+                Dim 下载器 As New 返回网页源码
+                rrr = 下载器.j(sm.ToString(), System.Text.Encoding.UTF8)
                 If rrr = "" And stopxc = False Then
                     失败次数 += 1
                     If 失败次数 <= 2 Then
@@ -984,9 +966,7 @@ Partial Public Class LotteryPageFetcher
                 Dim pp As New List(Of String())
                 Dim pp1 As New List(Of String())
                 Dim qhr1er(2) As String
-                Dim qhr1 As New System.Text.StringBuilder
-                Dim labu() As String = New String() {LocalizedText.Default.GetText(10086), LocalizedText.Default.GetText(10094)}
-                Dim sm1, sm As Uri
+                Dim sm As Uri
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     rr = LocalizedText.Default.GetText(10102)
                 Else
@@ -994,12 +974,11 @@ Partial Public Class LotteryPageFetcher
                 End If
                 Dim rm As String = Format(Now.AddDays(1 - 页号), LocalizedText.Default.GetText(10122))
                 _responseEncoding = System.Text.Encoding.UTF8
-                Dim W As Integer = Array.IndexOf(Route9Names, 彩票名称)
-                sm = New Uri(LocalizedText.Default.GetText(10142) & rm & LocalizedText.Default.GetText(10222) & Route9Codes(W))
+                Dim 序号 As Integer = Array.IndexOf(Route9Names, 彩票名称)
+                sm = New Uri(LocalizedText.Default.GetText(10142) & rm & LocalizedText.Default.GetText(10222) & Route9Codes(序号))
 
-                sm1 = sm
-                Dim ko As New 返回网页源码
-                rrr = ko.j(sm.ToString(), System.Text.Encoding.UTF8)
+                Dim 下载器 As New 返回网页源码
+                rrr = 下载器.j(sm.ToString(), System.Text.Encoding.UTF8)
                 If rrr = "" And stopxc = False Then
                     失败次数 += 1
                     If 失败次数 <= 2 Then
@@ -1076,7 +1055,6 @@ Partial Public Class LotteryPageFetcher
                 Dim scln As New List(Of String)
                 Dim pp1 As New List(Of String())
                 Dim qhr1er(2) As String
-                Dim qhr1 As New System.Text.StringBuilder
                 Dim labu() As String
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     rr = LocalizedText.Default.GetText(10536)
@@ -1084,11 +1062,11 @@ Partial Public Class LotteryPageFetcher
                     rr = LocalizedText.Default.GetText(10546)
                 End If
                 _responseEncoding = System.Text.Encoding.UTF8
-                Dim X As Integer = Array.IndexOf(Route6Names, 彩票名称)
+                Dim 序号 As Integer = Array.IndexOf(Route6Names, 彩票名称)
                 Dim rm As String = Format(Now.AddDays(1 - 页号), LocalizedText.Default.GetText(10556))
-                Dim D As New 返回网页源码
+                Dim 下载器 As New 返回网页源码
 
-                rrr = D.j(LocalizedText.Default.GetText(10576) & Route10Codes(X) & LocalizedText.Default.GetText(10650) & rm, System.Text.Encoding.UTF8)
+                rrr = 下载器.j(LocalizedText.Default.GetText(10576) & Route10Codes(序号) & LocalizedText.Default.GetText(10650) & rm, System.Text.Encoding.UTF8)
                 If rrr = "" And stopxc = False Then
                     失败次数 += 1
                     If 失败次数 <= 2 Then
@@ -1159,7 +1137,6 @@ Partial Public Class LotteryPageFetcher
                 Dim scln As New List(Of String)
                 Dim pp1 As New List(Of String())
                 Dim qhr1er(2) As String
-                Dim qhr1 As New System.Text.StringBuilder
                 Dim labu() As String
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     rr = LocalizedText.Default.GetText(10906)
@@ -1167,13 +1144,13 @@ Partial Public Class LotteryPageFetcher
                     rr = LocalizedText.Default.GetText(10916)
                 End If
                 _responseEncoding = System.Text.Encoding.UTF8
-                Dim R As Integer = Array.IndexOf(Route11Names, 彩票名称)
+                Dim 序号 As Integer = Array.IndexOf(Route11Names, 彩票名称)
                 Dim rm As String = Format(Now.AddDays(1 - 页号), LocalizedText.Default.GetText(10926))
-                Dim kn As New Uri(LocalizedText.Default.GetText(10950) & Route11Codes(R) & LocalizedText.Default.GetText(10996))
-                Dim ko As New Uri(LocalizedText.Default.GetText(11020) & Route11Codes(R) & LocalizedText.Default.GetText(11066) & rm)
+                Dim kn As New Uri(LocalizedText.Default.GetText(10950) & Route11Codes(序号) & LocalizedText.Default.GetText(10996))
+                Dim ko As New Uri(LocalizedText.Default.GetText(11020) & Route11Codes(序号) & LocalizedText.Default.GetText(11066) & rm)
 
-                Dim mv As New 返回网页源码
-                rrr = mv.j(ko.ToString, System.Text.Encoding.UTF8)
+                Dim 下载器 As New 返回网页源码
+                rrr = 下载器.j(ko.ToString, System.Text.Encoding.UTF8)
 
                 If rrr = "" And stopxc = False Then
                     失败次数 += 1
@@ -1269,23 +1246,19 @@ Partial Public Class LotteryPageFetcher
                 Dim rr As String = ""
                 Dim rrr As String = ""
                 Dim scln As New List(Of String)
-                Dim pp As New List(Of String())
                 Dim pp1 As New List(Of String())
                 Dim qhr1er(2) As String
-                Dim qhr1 As New System.Text.StringBuilder
-                Dim Split123() As String = New String() {LocalizedText.Default.GetText(11652), LocalizedText.Default.GetText(11660)}
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     rr = LocalizedText.Default.GetText(11668)
                 Else
                     rr = LocalizedText.Default.GetText(11678)
                 End If
                 _responseEncoding = System.Text.Encoding.UTF8
-                Dim W As Integer = Array.IndexOf(Route12Names, 彩票名称)
+                Dim 序号 As Integer = Array.IndexOf(Route12Names, 彩票名称)
                 ' 页号 goes into the address unchanged.
-                Dim sm As New Uri(LocalizedText.Default.GetText(11688) & Route12Codes(W) & LocalizedText.Default.GetText(11750) & 页号)
-                Dim sm1 As Uri = sm
-                Dim mv As New 返回网页源码
-                rrr = mv.j(sm.ToString(), System.Text.Encoding.UTF8)
+                Dim sm As New Uri(LocalizedText.Default.GetText(11688) & Route12Codes(序号) & LocalizedText.Default.GetText(11750) & 页号)
+                Dim 下载器 As New 返回网页源码
+                rrr = 下载器.j(sm.ToString(), System.Text.Encoding.UTF8)
                 If rrr = "" And stopxc = False Then
                     失败次数 += 1
                     If 失败次数 <= 2 Then
