@@ -144,11 +144,11 @@ Partial Public Class LotteryPageFetcher
         End If
     End Function
     '返回数字
-    Private Function ExtractDigits(ByVal o As String) As String
+    Private Function ExtractDigits(ByVal text As String) As String
         Dim sb As New StringBuilder
-        For I = 0 To o.Length - 1
+        For i = 0 To text.Length - 1
             ' IsNumeric is tested per character, so only single digits are kept.
-            If IsNumeric(o(I)) Then sb.Append(o(I))
+            If IsNumeric(text(i)) Then sb.Append(text(i))
         Next
         Return sb.ToString()
     End Function
@@ -171,8 +171,6 @@ Partial Public Class LotteryPageFetcher
         Dim 前区 As List(Of String) = New List(Of String)
         Dim 后区 As List(Of String) = New List(Of String)
         Dim 彩期 As List(Of String()) = New List(Of String())
-        Dim sb As StringBuilder = New StringBuilder
-        Dim 返回网页源码 As New 返回网页源码
         Dim 网页 As String
         Dim 一期号码() As String
 

@@ -94,15 +94,15 @@ Partial Public Class LotteryPageFetcher
         _pageResult = ""
         _requestFailed = False
         Dim threadreceive As New Threading.Thread(New ThreadStart(AddressOf RunGetRequest))
-        Dim b As New Stopwatch
-        threadreceive.IsBackground = 1
+        Dim sw As New Stopwatch
+        threadreceive.IsBackground = True
         threadreceive.Start()
-        b.Restart()
-        While _pageResult = "" And Not _requestFailed And b.ElapsedMilliseconds < 20000
+        sw.Restart()
+        While _pageResult = "" And Not _requestFailed And sw.ElapsedMilliseconds < 20000
             Application.DoEvents()
             If stopxc = True Then Exit While
         End While
-        b.Stop()
+        sw.Stop()
         threadreceive.Abort()
         If _getRequest IsNot Nothing Then _getRequest.Abort()
         _getRequest = Nothing
@@ -115,24 +115,21 @@ Partial Public Class LotteryPageFetcher
     ''' <remarks></remarks>
     Private Sub RunGetRequest()
         System.GC.Collect()
-        Dim msg As String = ""
-        Dim request2 As HttpWebRequest = WebRequest.Create(get参数.GetPageUri)
-        _getRequest = request2
+        Dim request As HttpWebRequest = WebRequest.Create(get参数.GetPageUri)
+        _getRequest = request
         Try
-            msg &= "begin .Create()" & get参数.GetPageUri.AbsoluteUri & " "
-            request2.Method = "GET"
-            request2.Timeout = 20000
-            request2.ReadWriteTimeout = request2.Timeout
-            request2.Referer = get参数.RefPageUri.AbsoluteUri
-            request2.UserAgent = "Mozilla/4.0 (compatible; MSIE 6.0; Windows NT 5.1; SV1)"
-            request2.KeepAlive = True
-            request2.Proxy = Nothing
-            request2.CookieContainer = New CookieContainer
-            request2.CookieContainer.SetCookies(get参数.GetPageUri, get参数.Cookies)
-            request2.BeginGetResponse(New AsyncCallback(AddressOf OnGetResponse), request2)
+            request.Method = "GET"
+            request.Timeout = 20000
+            request.ReadWriteTimeout = request.Timeout
+            request.Referer = get参数.RefPageUri.AbsoluteUri
+            request.UserAgent = "Mozilla/4.0 (compatible; MSIE 6.0; Windows NT 5.1; SV1)"
+            request.KeepAlive = True
+            request.Proxy = Nothing
+            request.CookieContainer = New CookieContainer
+            request.CookieContainer.SetCookies(get参数.GetPageUri, get参数.Cookies)
+            request.BeginGetResponse(New AsyncCallback(AddressOf OnGetResponse), request)
         Catch e As Exception
-            msg &= "异常" & get参数.GetPageUri.AbsoluteUri & " " & e.Message & " "
-            request2.Abort()
+            request.Abort()
             _requestFailed = True
         End Try
     End Sub
@@ -154,7 +151,6 @@ Partial Public Class LotteryPageFetcher
             Return
         End Try
         Dim streamResponse As StreamReader = New StreamReader(response.GetResponseStream(), _responseEncoding)
-        Dim sbReturnString As New StringBuilder
         Try
             If ar Is Nothing Then Return
             get参数.Cookies = request.CookieContainer.GetCookieHeader(get参数.GetPageUri)
@@ -187,14 +183,14 @@ Partial Public Class LotteryPageFetcher
         _pageResult = ""
         _requestFailed = False
         Dim threadreceive As New Threading.Thread(New ThreadStart(AddressOf RunPostRequest))
-        Dim b As New Stopwatch
-        threadreceive.IsBackground = 1
+        Dim sw As New Stopwatch
+        threadreceive.IsBackground = True
         threadreceive.Start()
-        b.Restart()
-        While _pageResult = "" And Not _requestFailed And b.ElapsedMilliseconds < 10000
+        sw.Restart()
+        While _pageResult = "" And Not _requestFailed And sw.ElapsedMilliseconds < 10000
             Application.DoEvents()
         End While
-        b.Stop()
+        sw.Stop()
         threadreceive.Abort()
         Return _pageResult
     End Function
@@ -229,7 +225,7 @@ Partial Public Class LotteryPageFetcher
             os.Write(py, 0, py.Length)
             os.Close()
             request.BeginGetResponse(New AsyncCallback(AddressOf OnPostResponse), request)
-        Catch axc As Exception
+        Catch e As Exception
             request.Abort()
             _requestFailed = True
         End Try
@@ -251,7 +247,6 @@ Partial Public Class LotteryPageFetcher
             Return
         End Try
         Dim streamResponse As StreamReader = New StreamReader(response.GetResponseStream(), _responseEncoding)
-        Dim sbReturnString As New StringBuilder
         Try
             If ar Is Nothing Then Return
             _pageResult = streamResponse.ReadToEnd
@@ -295,30 +290,30 @@ Partial Public Class LotteryPageFetcher
     ''' <summary>
     ''' Cookies保存函数
     ''' </summary>
-    ''' <param name="file__1"></param>
+    ''' <param name="file"></param>
     ''' <param name="cookieJar"></param>
     ''' <remarks></remarks>
-    Public Shared Sub WriteCookiesToDisk(ByVal file__1 As String, ByVal cookieJar As CookieContainer)
-        Using stream As Stream = System.IO.File.Create(file__1)
+    Public Shared Sub WriteCookiesToDisk(ByVal file As String, ByVal cookieJar As CookieContainer)
+        Using stream As Stream = System.IO.File.Create(file)
             Try
                 Console.Out.Write("Writing cookies to disk... ")
                 Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
                 formatter.Serialize(stream, cookieJar)
                 Console.Out.WriteLine("Done.")
-            Catch e__2 As Exception
-                Console.Out.WriteLine(("Problem writing cookies to disk: " + e__2.GetType.ToString))
+            Catch e As Exception
+                Console.Out.WriteLine(("Problem writing cookies to disk: " + e.GetType.ToString))
             End Try
         End Using
     End Sub
     ''' <summary>
     ''' Cookies读取函数
     ''' </summary>
-    ''' <param name="file__1"></param>
+    ''' <param name="file"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Shared Function ReadCookiesFromDisk(ByVal file__1 As String) As CookieContainer
+    Public Shared Function ReadCookiesFromDisk(ByVal file As String) As CookieContainer
         Try
-            Using stream As Stream = System.IO.File.Open(file__1, FileMode.Open)
+            Using stream As Stream = System.IO.File.Open(file, FileMode.Open)
                 Console.Out.Write("Reading cookies from disk... ")
                 Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
                 Console.Out.WriteLine("Done.")
@@ -368,7 +363,6 @@ Partial Public Class LotteryPageFetcher
         _periodNumbers.Clear()
         cn理论截止时间Arr.Clear()
         Dim start As Date
-        Dim 当前日期 As String = Format(Now, "yyyyMMdd")
         Dim index彩票 As Integer = Array.IndexOf(全部彩票名称, 彩票名称)
         Dim 最后销售期 As String
 
@@ -446,9 +440,9 @@ Partial Public Class LotteryPageFetcher
 
         For i As Integer = 0 To cn理论截止时间Arr.Count - 1
             If cn理论截止时间Arr.Item(i) > Format(thisM, "HH:mm") Then
-                Dim thismjz As Date = Date.Parse(Format(Now, "yyyy-MM-dd ") & cn理论截止时间Arr.Item(i))
+                Dim 截止时间 As Date = Date.Parse(Format(Now, "yyyy-MM-dd ") & cn理论截止时间Arr.Item(i))
 
-                If DateTime.Compare(thisM, thismjz.AddSeconds(-提前截止秒数)) < 0 Then
+                If DateTime.Compare(thisM, 截止时间.AddSeconds(-提前截止秒数)) < 0 Then
                     Return Format(Now, "yyyyMMdd-") & _periodNumbers.Item(i Mod _periodNumbers.Count)
                 Else
                     Return Format(Now, "yyyyMMdd-") & _periodNumbers.Item((i + 1) Mod _periodNumbers.Count)
@@ -464,8 +458,6 @@ Partial Public Class LotteryPageFetcher
     ''' <returns></returns>
     Public Function 返回理论销售截止时间(ByVal 提前截止秒数 As Integer) As Date
         BuildPeriodSchedule()
-
-        Dim thisM As Date = Now
 
         Dim 期号 As String = 返回理论当前销售期(提前截止秒数).Split("-")(1)
         Dim 理论截止 As Date

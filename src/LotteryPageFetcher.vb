@@ -144,7 +144,7 @@ Partial Public Class LotteryPageFetcher
     ''' Field initializers run right after MyBase.New(), so the thread object exists before the
     ''' constructor body reaches Start.
     ''' </summary>
-    Public _updateThread As Thread = New System.Threading.Thread(AddressOf UpdateLoop)
+    Public _updateThread As New Thread(AddressOf UpdateLoop)
     Public _scanIndexes As New List(Of Integer)
     Public _scanNames As New List(Of String)
     Public _scanCounts As New List(Of Integer)
