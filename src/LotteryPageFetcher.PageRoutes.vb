@@ -685,7 +685,7 @@ Partial Public Class LotteryPageFetcher
                 Dim rrr As String = ""
                 Dim scln As New List(Of String)
                 Dim pp As New List(Of String())
-                Dim qhr9(2) As String
+                Dim 一期号码(2) As String
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     rr = LocalizedText.Default.GetText(8528)
                 Else
@@ -712,13 +712,13 @@ Partial Public Class LotteryPageFetcher
                     scln = Split(rrr, LocalizedText.Default.GetText(8786)).ToList
                     For i = 0 To scln.Count - 1
                         Dim vm As String = scln(i)
-                        ReDim qhr9(2)
+                        ReDim 一期号码(2)
                         ' The issue is the first six characters of each record.
-                        qhr9(0) = vm.Substring(0, 6)
-                        qhr9(1) = Split(vm, LocalizedText.Default.GetText(8798))(1)
-                        qhr9(1) = Split(qhr9(1), LocalizedText.Default.GetText(8820))(0)
-                        qhr9(2) = Split(vm, LocalizedText.Default.GetText(8826))(1)
-                        pp.Add(qhr9.Clone)
+                        一期号码(0) = vm.Substring(0, 6)
+                        一期号码(1) = Split(vm, LocalizedText.Default.GetText(8798))(1)
+                        一期号码(1) = Split(一期号码(1), LocalizedText.Default.GetText(8820))(0)
+                        一期号码(2) = Split(vm, LocalizedText.Default.GetText(8826))(1)
+                        pp.Add(一期号码.Clone)
                     Next
                     For i = pp.Count - 1 To 0 Step -1
                         If rr = LocalizedText.Default.GetText(8852) Then
@@ -756,7 +756,7 @@ Partial Public Class LotteryPageFetcher
                 Dim scln As New List(Of String)
                 Dim pp As New List(Of String())
                 Dim pp1 As New List(Of String())
-                Dim qhr9(2) As String
+                Dim 一期号码(2) As String
                 Dim ps() As String
                 Dim mi As String
 
@@ -799,15 +799,15 @@ Partial Public Class LotteryPageFetcher
                         pp.Add(New String() {ps(1), ps(2), ps(3)})
                     Next
                     For i = 0 To pp.Count - 1
-                        qhr9(0) = Split(pp(i)(0), LocalizedText.Default.GetText(9290))(0)
+                        一期号码(0) = Split(pp(i)(0), LocalizedText.Default.GetText(9290))(0)
                         mi = pp(i)(2)
                         mi = Split(mi, LocalizedText.Default.GetText(9296))(1)
                         ps = mi.Split(New String() {LocalizedText.Default.GetText(9302)}, StringSplitOptions.RemoveEmptyEntries)
                         ' A row with no numbers is not added, and its time is never built.
                         If ps.Length = 0 Then
-                            qhr9(1) = ""
+                            一期号码(1) = ""
                         Else
-                            qhr9(1) = Join(ps, LocalizedText.Default.GetText(9308))
+                            一期号码(1) = Join(ps, LocalizedText.Default.GetText(9308))
                             mi = pp(i)(1)
                             mi = Split(mi, LocalizedText.Default.GetText(9314))(1)
                             ' Keeps the first 5 and last 8 characters. For example,
@@ -816,11 +816,11 @@ Partial Public Class LotteryPageFetcher
                             mi = Strings.Left(mi, 5) & LocalizedText.Default.GetText(9320) & Strings.Right(mi, 8)
                             ' The first four characters of rm lead the time text, so the time
                             ' follows the requested day.
-                            qhr9(2) = rm.Substring(0, 4) & LocalizedText.Default.GetText(9326) & mi
-                            ' Clone is needed because qhr9 is one array reused for every row;
+                            一期号码(2) = rm.Substring(0, 4) & LocalizedText.Default.GetText(9326) & mi
+                            ' Clone is needed because 一期号码 is one array reused for every row;
                             ' adding it directly would make every row share the last values
                             ' written.
-                            pp1.Add(qhr9.Clone)
+                            pp1.Add(一期号码.Clone)
                         End If
                     Next
                     For i = 0 To pp1.Count - 1
@@ -879,7 +879,7 @@ Partial Public Class LotteryPageFetcher
                 Dim scln As New List(Of String)
                 Dim pp As New List(Of String())
                 Dim pp1 As New List(Of String())
-                Dim qhr1er(2) As String
+                Dim 一期号码(2) As String
                 Dim sm As Uri
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     rr = LocalizedText.Default.GetText(9668)
@@ -902,7 +902,7 @@ Partial Public Class LotteryPageFetcher
                 End If
                 Try
                     ' Rows on this route have two cells, issue and numbers, with no time.
-                    ReDim qhr1er(1)
+                    ReDim 一期号码(1)
                     scln = rrr.Split(New String() {LocalizedText.Default.GetText(9834)}, StringSplitOptions.RemoveEmptyEntries).ToList
                     For i = 0 To scln.Count - 1
                         ' Each record needs at least two non-empty cells; otherwise the page
@@ -911,11 +911,11 @@ Partial Public Class LotteryPageFetcher
                         pp.Add(New String() {pp8(0), pp8(1)})
                     Next
                     For i = 0 To pp.Count - 1
-                        qhr1er(0) = pp(i)(0)
-                        qhr1er(1) = pp(i)(1)
-                        ' Clone is needed because qhr1er is allocated once and reused for every
+                        一期号码(0) = pp(i)(0)
+                        一期号码(1) = pp(i)(1)
+                        ' Clone is needed because 一期号码 is allocated once and reused for every
                         ' row.
-                        pp1.Add(qhr1er.Clone)
+                        pp1.Add(一期号码.Clone)
 
                     Next
 
@@ -965,7 +965,7 @@ Partial Public Class LotteryPageFetcher
                 Dim scln As New List(Of String)
                 Dim pp As New List(Of String())
                 Dim pp1 As New List(Of String())
-                Dim qhr1er(2) As String
+                Dim 一期号码(2) As String
                 Dim sm As Uri
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     rr = LocalizedText.Default.GetText(10102)
@@ -987,7 +987,7 @@ Partial Public Class LotteryPageFetcher
                 End If
                 Try
 
-                    ReDim qhr1er(1)
+                    ReDim 一期号码(1)
                     ' The piece after the final marker is dropped, and the rest is rejoined
                     ' without that marker before being split into rows.
                     scln = Split(rrr, LocalizedText.Default.GetText(10240)).ToList
@@ -1001,13 +1001,13 @@ Partial Public Class LotteryPageFetcher
                         End If
                     Next
                     For i = 0 To scln.Count - 1
-                        qhr1er(0) = Split(Split(scln(i), LocalizedText.Default.GetText(10280))(1), LocalizedText.Default.GetText(10296))(0)
-                        qhr1er(1) = Split(Split(scln(i), LocalizedText.Default.GetText(10302))(1), LocalizedText.Default.GetText(10312))(0)
-                        If qhr1er(1) = "" Then
+                        一期号码(0) = Split(Split(scln(i), LocalizedText.Default.GetText(10280))(1), LocalizedText.Default.GetText(10296))(0)
+                        一期号码(1) = Split(Split(scln(i), LocalizedText.Default.GetText(10302))(1), LocalizedText.Default.GetText(10312))(0)
+                        If 一期号码(1) = "" Then
                             Continue For
                         Else
-                            ' Clone is needed because qhr1er is reused across rows.
-                            pp1.Add(qhr1er.Clone)
+                            ' Clone is needed because 一期号码 is reused across rows.
+                            pp1.Add(一期号码.Clone)
                         End If
                     Next
                     For i = pp1.Count - 1 To 0 Step -1
@@ -1054,7 +1054,7 @@ Partial Public Class LotteryPageFetcher
                 Dim rrr As String = ""
                 Dim scln As New List(Of String)
                 Dim pp1 As New List(Of String())
-                Dim qhr1er(2) As String
+                Dim 一期号码(2) As String
                 Dim labu() As String
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     rr = LocalizedText.Default.GetText(10536)
@@ -1081,10 +1081,10 @@ Partial Public Class LotteryPageFetcher
                         ' rm is reused to hold each row's text; the page day is not needed once
                         ' the request is made.
                         rm = scln(i)
-                        ReDim qhr1er(2)
+                        ReDim 一期号码(2)
                         ' The issue is the text between the first '第' and the next '期'. A row
                         ' without '第' throws, and the page returns empty.
-                        qhr1er(0) = rm.Split("第"c)(1).Split("期"c)(0)
+                        一期号码(0) = rm.Split("第"c)(1).Split("期"c)(0)
                         labu = rm.Split(New String() {LocalizedText.Default.GetText(10740), LocalizedText.Default.GetText(10746)}, StringSplitOptions.RemoveEmptyEntries)
                         labu = FilterNumericStrings(labu)
                         ' One name keeps the first ten numeric tokens and the others keep five;
@@ -1094,10 +1094,10 @@ Partial Public Class LotteryPageFetcher
                         Else
                             labu = labu.Take(5).ToArray
                         End If
-                        qhr1er(1) = Join(labu, LocalizedText.Default.GetText(10764))
+                        一期号码(1) = Join(labu, LocalizedText.Default.GetText(10764))
                         ' The time is the text before the marker and after the first '>'.
-                        qhr1er(2) = Split(rm, LocalizedText.Default.GetText(10770))(0).Split(">"c)(1)
-                        pp1.Add(qhr1er.Clone)
+                        一期号码(2) = Split(rm, LocalizedText.Default.GetText(10770))(0).Split(">"c)(1)
+                        pp1.Add(一期号码.Clone)
                     Next
 
                     For i = pp1.Count - 1 To 0 Step -1
@@ -1136,7 +1136,7 @@ Partial Public Class LotteryPageFetcher
                 Dim rrr As String = ""
                 Dim scln As New List(Of String)
                 Dim pp1 As New List(Of String())
-                Dim qhr1er(2) As String
+                Dim 一期号码(2) As String
                 Dim labu() As String
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     rr = LocalizedText.Default.GetText(10906)
@@ -1169,29 +1169,29 @@ Partial Public Class LotteryPageFetcher
                         ' of the page is kept.
                         Try
                             rm = scln(i)
-                            ReDim qhr1er(2)
+                            ReDim 一期号码(2)
                             ' The issue is cut between two markers, then the listed pieces are
                             ' removed by splitting and rejoining with no separator.
-                            qhr1er(0) = Join(Split(Split(rm, LocalizedText.Default.GetText(11156))(1), LocalizedText.Default.GetText(11186))(0).Split(New String() {LocalizedText.Default.GetText(11200), LocalizedText.Default.GetText(11206), LocalizedText.Default.GetText(11212), LocalizedText.Default.GetText(11218)}, StringSplitOptions.RemoveEmptyEntries), "")
+                            一期号码(0) = Join(Split(Split(rm, LocalizedText.Default.GetText(11156))(1), LocalizedText.Default.GetText(11186))(0).Split(New String() {LocalizedText.Default.GetText(11200), LocalizedText.Default.GetText(11206), LocalizedText.Default.GetText(11212), LocalizedText.Default.GetText(11218)}, StringSplitOptions.RemoveEmptyEntries), "")
                             If 彩票名称 = LocalizedText.Default.GetText(11224) Then
                                 labu = Split(rm, LocalizedText.Default.GetText(11236))(1).Split(New String() {LocalizedText.Default.GetText(11274), LocalizedText.Default.GetText(11288)}, StringSplitOptions.RemoveEmptyEntries)
                                 labu = FilterNumericStrings(labu)
                                 labu = labu.Take(10).ToArray
-                                qhr1er(1) = Join(labu, LocalizedText.Default.GetText(11294))
+                                一期号码(1) = Join(labu, LocalizedText.Default.GetText(11294))
                             Else
                                 labu = Split(rm, LocalizedText.Default.GetText(11300))(1).Split(New String() {LocalizedText.Default.GetText(11338), LocalizedText.Default.GetText(11344)}, StringSplitOptions.RemoveEmptyEntries)
                                 labu = FilterNumericStrings(labu)
                                 labu = labu.Take(5).ToArray
-                                qhr1er(1) = Join(labu, LocalizedText.Default.GetText(11350))
+                                一期号码(1) = Join(labu, LocalizedText.Default.GetText(11350))
                             End If
-                            qhr1er(2) = Split(Split(rm, LocalizedText.Default.GetText(11356))(1), LocalizedText.Default.GetText(11386))(0)
+                            一期号码(2) = Split(Split(rm, LocalizedText.Default.GetText(11356))(1), LocalizedText.Default.GetText(11386))(0)
                             If 彩票名称 = LocalizedText.Default.GetText(11398) Then
                                 ' Both prefixes are formatted from Now, not from rm.
-                                qhr1er(2) = Format(Now, LocalizedText.Default.GetText(11410)) & qhr1er(2)
+                                一期号码(2) = Format(Now, LocalizedText.Default.GetText(11410)) & 一期号码(2)
                             Else
-                                qhr1er(2) = Format(Now, LocalizedText.Default.GetText(11424)) & qhr1er(2)
+                                一期号码(2) = Format(Now, LocalizedText.Default.GetText(11424)) & 一期号码(2)
                             End If
-                            pp1.Add(qhr1er.Clone)
+                            pp1.Add(一期号码.Clone)
                         Catch ex As Exception
                         End Try
                     Next
@@ -1247,7 +1247,7 @@ Partial Public Class LotteryPageFetcher
                 Dim rrr As String = ""
                 Dim scln As New List(Of String)
                 Dim pp1 As New List(Of String())
-                Dim qhr1er(2) As String
+                Dim 一期号码(2) As String
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     rr = LocalizedText.Default.GetText(11668)
                 Else
@@ -1270,21 +1270,21 @@ Partial Public Class LotteryPageFetcher
                     rrr = Split(rrr, LocalizedText.Default.GetText(11788))(0)
                     scln = Split(rrr, LocalizedText.Default.GetText(11804)).ToList
                     scln.RemoveAt(0)
-                    ReDim qhr1er(2)
+                    ReDim 一期号码(2)
                     For i = 0 To scln.Count - 1
-                        qhr1er(0) = Split(Split(scln(i), LocalizedText.Default.GetText(11814))(1), LocalizedText.Default.GetText(11826))(0)
+                        一期号码(0) = Split(Split(scln(i), LocalizedText.Default.GetText(11814))(1), LocalizedText.Default.GetText(11826))(0)
                         ' The numbers come from piece index 2; for one name, piece index 3 is
                         ' appended after the inserted text.
-                        qhr1er(1) = Split(Split(scln(i), LocalizedText.Default.GetText(11840))(2), LocalizedText.Default.GetText(11852))(0)
-                        If qhr1er(1) = "" Then
+                        一期号码(1) = Split(Split(scln(i), LocalizedText.Default.GetText(11840))(2), LocalizedText.Default.GetText(11852))(0)
+                        If 一期号码(1) = "" Then
                             Continue For
                         Else
                             If 彩票名称 = LocalizedText.Default.GetText(11866) Then
-                                qhr1er(1) &= LocalizedText.Default.GetText(11880) & Split(Split(scln(i), LocalizedText.Default.GetText(11886))(3), LocalizedText.Default.GetText(11898))(0)
+                                一期号码(1) &= LocalizedText.Default.GetText(11880) & Split(Split(scln(i), LocalizedText.Default.GetText(11886))(3), LocalizedText.Default.GetText(11898))(0)
                             End If
                             ' The time is cut from the last piece.
-                            qhr1er(2) = Split(Split(scln(i), LocalizedText.Default.GetText(11912)).Last, LocalizedText.Default.GetText(11924))(0)
-                            pp1.Add(qhr1er.Clone)
+                            一期号码(2) = Split(Split(scln(i), LocalizedText.Default.GetText(11912)).Last, LocalizedText.Default.GetText(11924))(0)
+                            pp1.Add(一期号码.Clone)
                         End If
                     Next
                     For i = pp1.Count - 1 To 0 Step -1
