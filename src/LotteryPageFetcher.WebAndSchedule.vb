@@ -436,13 +436,13 @@ Partial Public Class LotteryPageFetcher
 
     Public Function 返回理论当前销售期(ByVal 提前截止秒数 As Integer) As String
         BuildPeriodSchedule()
-        Dim thisM As Date = Now
+        Dim 现在 As Date = Now
 
         For i As Integer = 0 To cn理论截止时间Arr.Count - 1
-            If cn理论截止时间Arr.Item(i) > Format(thisM, "HH:mm") Then
+            If cn理论截止时间Arr.Item(i) > Format(现在, "HH:mm") Then
                 Dim 截止时间 As Date = Date.Parse(Format(Now, "yyyy-MM-dd ") & cn理论截止时间Arr.Item(i))
 
-                If DateTime.Compare(thisM, 截止时间.AddSeconds(-提前截止秒数)) < 0 Then
+                If DateTime.Compare(现在, 截止时间.AddSeconds(-提前截止秒数)) < 0 Then
                     Return Format(Now, "yyyyMMdd-") & _periodNumbers.Item(i Mod _periodNumbers.Count)
                 Else
                     Return Format(Now, "yyyyMMdd-") & _periodNumbers.Item((i + 1) Mod _periodNumbers.Count)
